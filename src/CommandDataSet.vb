@@ -81,6 +81,7 @@ Public Class CommandDataSet
             ' ExecuteNonQuery needs the connection opened above, and Fill leaves an already open
             ' connection open, so both statements share one session.
             objKeiriDataAdapter.UpdateCommand.ExecuteNonQuery()
+            UpdateSearchCreate = True
 
         Catch ex As Exception
 
