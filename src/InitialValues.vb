@@ -122,12 +122,7 @@ Public Class InitialValues
                 '文字列用メモリバッファ開放
                 stBuffer = Nothing
 
-                Dim vReturn As Object = Nothing
-                If vReturn Is Nothing Then
-                    vReturn = Activator.CreateInstance(GetType(UInteger))
-                End If
-
-                lResult = vReturn
+                lResult = 0
 
         End Select
     End Function
